@@ -8,15 +8,17 @@ Imports System.Text
 Imports System.ComponentModel
 
 ''' <summary>
-''' Backs up one folder tree per StartCopy. Work runs on a BackgroundWorker, so every event except
-''' FinishedCopy and CopyStopped is raised on the worker thread.
+''' Backs up every source folder tree of the job, each into its own destination, per StartCopy.
+''' Work runs on a BackgroundWorker, so every event except FinishedCopy and CopyStopped is raised
+''' on the worker thread.
 ''' </summary>
-Class clsCopyFolder
+Namespace SJCopy
+Class clsXcopy
 
-    Private WithEvents cFile As New Spacejock.clsFile(clsShared.cLog)
+    Private WithEvents cFile As New Lorbeto.clsFile(clsShared.cLog)
     Event Progress(ByVal ProgressString As String)
     Event DoingFolder(ByVal Foldername As String)
-    Event ErrorRpt(ByVal ErrorDetails As String)
+    Event ErrorRpt(ByVal ErrorDetails As String, ByVal Ex As Exception)
     Event CopyProgress(ByVal AmountCopied As Long, ByVal FileSize As Long)
     Event CopyStopped()
     Event FinishedCopy() 'raised when all files and folders in SourceFolder have been processed
@@ -27,12 +29,22 @@ Class clsCopyFolder
     Dim cJob As clsJob
     Dim mVarCopyCount As Integer
     Dim mvarStopCopy As Boolean
+    Dim mvarPaused As Boolean
+    Dim CurrentSource As String
     Dim CacheCount As Integer
     Dim MaxCacheFileSize_KB As Long
     Dim CacheMem_MB As Long
     Dim CurrentCacheUse As Long
     Dim LoadedCount As Integer
 
+    Public Sub PauseUnpause()
+        mvarPaused = Not mvarPaused
+    End Sub
+    Public ReadOnly Property Paused() As Boolean
+        Get
+            Paused = mvarPaused
+        End Get
+    End Property
     Public Sub StopCopy()
         mvarStopCopy = True
         cFile.StopCopy()
@@ -79,8 +91,7 @@ Class clsCopyFolder
         'Cache variables
         cJob = JobClass
         mvarStopCopy = False
-        RecoveryFile = IO.Path.Combine(cJob.ParsedDest, "HowToRestore.txt")
-        colRecovery.Clear()
+        mvarPaused = False
         mvarFilesProcessed = 0
         mvarFoldersProcessed = 0
         mVarCopyCount = 0
@@ -105,13 +116,32 @@ E:
     End Sub
 
     Private Sub BGWork_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
-        CopyFolderRecursed(cJob.SourceFolder, cJob.ParsedDest)
+        For Each CurrentSource In cJob.ParsedSources
+            If mvarStopCopy Then Exit For
+            colRecovery.Clear()
+            CopyFolderRecursed(CurrentSource, cJob.ParsedDest(CurrentSource))
+            If cJob.Differential Then WriteRecovery()
+        Next
     End Sub
     ''' <summary>
     ''' RunWorkerCompleted returns to the thread that called RunWorkerAsync when it has a sync
     ''' context, so FinishedCopy reaches the UI thread.
     ''' </summary>
     Private Sub BGWork_Done(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
+        'Report final outcome
+        If mvarStopCopy Then RaiseEvent CopyStopped()
+        colRecovery.Clear()
+
+        'Tell the calling module that it has finished
+        RaiseEvent FinishedCopy()
+        mvarStopCopy = False
+
+    End Sub
+    ''' <summary>
+    ''' Writes the current destination's own recovery list of a differential run.
+    ''' </summary>
+    Private Sub WriteRecovery()
+        RecoveryFile = IO.Path.Combine(cJob.ParsedDest(CurrentSource), "HowToRestore.txt")
 
         'If all goes well there will be no recovery file left
         cFile.EraseFile(RecoveryFile)
@@ -119,10 +149,7 @@ E:
         ' run leaves only this run's.
         cFile.EraseFile(cFile.FileWithoutExt(RecoveryFile) & ".zip")
 
-        'Report final outcome
-        If mvarStopCopy Then
-            RaiseEvent CopyStopped()
-        Else
+        If Not mvarStopCopy Then
             'Write the Recovery Instructions file
             Dim sbWrite As New StringBuilder
             Try
@@ -138,7 +165,7 @@ E:
 
                 'Zip and clean up the Recovery Instructions file
                 Dim cZip As New SJZip.clsZip
-                cZip.RootDirectory = cJob.ParsedDest
+                cZip.RootDirectory = cJob.ParsedDest(CurrentSource)
                 ' The text file is erased only after a successful zip, so the instructions survive
                 ' unzipped if zipping fails.
                 If cZip.Zip(cFile.FileWithoutExt(RecoveryFile) & ".zip", RecoveryFile) Then
@@ -150,11 +177,6 @@ E:
                 clsShared.cLog.AddAction(ex, MethodBase.GetCurrentMethod())
             End Try
         End If
-        colRecovery.Clear()
-
-        'Tell the calling module that it has finished
-        RaiseEvent FinishedCopy()
-        mvarStopCopy = False
 
     End Sub
 #End Region
@@ -211,7 +233,7 @@ E:
 
             'Call XCopy which will do the file by file comparison or it will just copy all matched files
             If XCopy(AllFiles, SourceFolder, DestFolder) = False Then
-                If mvarStopCopy = False Then RaiseEvent ErrorRpt("Error copying one or more files in " & SourceFolder)        'Repeated in xCopy sub.
+                If mvarStopCopy = False Then RaiseEvent ErrorRpt("Error copying one or more files in " & SourceFolder, New IO.IOException("Not every file in the folder was copied."))        'Repeated in xCopy sub.
             End If
             AllFiles.Clear()
 
@@ -230,7 +252,7 @@ E:
                     Else
                         'failed
                         CopyFolderRecursed = False
-                        If mvarStopCopy = False Then RaiseEvent ErrorRpt("Error copying " & CStr(sDirectory))
+                        If mvarStopCopy = False Then RaiseEvent ErrorRpt("Error copying " & CStr(sDirectory), New IO.IOException("The folder was not copied in full."))
                         ' The first failed subfolder abandons its remaining siblings, and False
                         ' propagates to every ancestor.
                         Exit Function
@@ -273,11 +295,14 @@ E:
 
         'Loop through all files that match the filter ... copying those newer and larger than cache max file size directly
         For Each sFilename In AllFiles
+            Do While mvarPaused And Not mvarStopCopy
+                SJVars.clsShared.cDelay.DoEvents()
+            Loop
             ' AllFiles entries are names relative to SourceFolder.
             DestFilename = IO.Path.Combine(DestFolder, sFilename)
             bResult = False
 
-            Dim SourceFile As New Spacejock.clsFileType
+            Dim SourceFile As New Lorbeto.clsFileType
             SourceFile.ReadFileDetails(IO.Path.Combine(SourceFolder, sFilename))
 
             SJVars.clsShared.cDelay.RegularDoEvents()
@@ -287,7 +312,7 @@ E:
             If cJob.Differential Then
                 ' Strips the destination root from DestFolder so the same subfolder is looked up
                 ' under the primary backup.
-                Dim PrimaryDir As String = IO.Path.Combine(cJob.ParsedDifferentialPrimary, Replace(DestFolder, cJob.ParsedDest, ""))
+                Dim PrimaryDir As String = IO.Path.Combine(cJob.ParsedDifferentialPrimary(CurrentSource), Replace(DestFolder, cJob.ParsedDest(CurrentSource), ""))
                 Dim PrimaryFull As String = IO.Path.Combine(PrimaryDir, sFilename)
                 Dim bUpToDate As Boolean
                 If IsCopyRequired(SourceFile, PrimaryFull) Then
@@ -343,7 +368,7 @@ E:
                         XCopy = False
                         If mvarStopCopy = False Then
                             RaiseEvent Progress("COPY FAILED")
-                            RaiseEvent ErrorRpt("Error copying to " & DestFilename)
+                            RaiseEvent ErrorRpt("Error copying to " & DestFilename, New IO.IOException("The file could not be copied."))
                         End If
                     End If
                     mvarFilesProcessed += 1
@@ -368,7 +393,7 @@ E:
                     Else
                         XCopy = False
                         RaiseEvent Progress("Reading " & sFilename & " ... FAILED")
-                        RaiseEvent ErrorRpt("Error copying " & SourceFile.strFilenameOnly)
+                        RaiseEvent ErrorRpt("Error copying " & SourceFile.strFilenameOnly, New IO.IOException("The file could not be read."))
                     End If
                 End If
 
@@ -400,7 +425,7 @@ E:
     ''' True when the target is missing or OnlyCopyNewer is off. Otherwise true only for a newer
     ''' source, or for equal mod dates with differing sizes. An older source is never copied.
     ''' </summary>
-    Private Function IsCopyRequired(ByVal SourceFile As Spacejock.clsFileType, ByVal DestFilename As String) As Boolean
+    Private Function IsCopyRequired(ByVal SourceFile As Lorbeto.clsFileType, ByVal DestFilename As String) As Boolean
 
         IsCopyRequired = False
 
@@ -408,7 +433,7 @@ E:
             IsCopyRequired = True
         Else
             'Check Date Restriction Criteria - fullfill this first so we can filter on files if needed
-            Dim TargetFile As New Spacejock.clsFileType
+            Dim TargetFile As New Lorbeto.clsFileType
             TargetFile.ReadFileDetails(DestFilename)
             If cJob.OnlyCopyNewer = False Then
                 IsCopyRequired = True
@@ -429,7 +454,7 @@ E:
         WriteBuffer = True
 
         'write back
-        For Each ActualFile As Spacejock.clsFileType In ActualFiles
+        For Each ActualFile As Lorbeto.clsFileType In ActualFiles
             ' Cached files are written straight into Destfolder by bare filename.
             DestFilename = IO.Path.Combine(Destfolder, ActualFile.strFilenameOnly)
             Try
@@ -439,7 +464,7 @@ E:
                 cFile.SetFileDateTime(DestFilename, ActualFile.dFileModDate)
                 RaiseEvent Progress("Wrote " & ActualFile.strFilenameOnly)
             Catch ex As Exception
-                RaiseEvent ErrorRpt("ERROR writing " & ActualFile.strFilenameOnly)
+                RaiseEvent ErrorRpt("ERROR writing " & ActualFile.strFilenameOnly, ex)
                 WriteBuffer = False
             End Try
             CurrentCacheUse -= ActualFile.lFileSize
@@ -468,3 +493,4 @@ E:
 
 
 End Class
+End Namespace

@@ -5,7 +5,7 @@ Friend Class clsCounter
     Public Event FillingFolder(ByVal Foldername As String)
     Public Event ErrorRpt(ByVal ErrorDetails As String)
 
-    Private WithEvents cFile As New Lorbeto.clsFile(LorreNex.clsShared.cLog)
+    Private WithEvents cFile As New Lorbeto.clsFile(SJVars.clsShared.cLog)
     Private colFolders As New Collection
     Private ValidExt As String
     Private AfterDate As Date

@@ -8,7 +8,7 @@ Public Class clsExcludeFolders
 
     Dim colExcludeFolders As New Collection
     Dim ExcludeContent As String
-    Dim cFile As New Spacejock.clsFile(clsShared.cLog)
+    Dim cFile As New Lorbeto.clsFile(clsShared.cLog)
 
     Public Function ExcludeThisFolder(ByVal FullPath As String) As Boolean
         Try

@@ -5,12 +5,13 @@ Imports SJVars.clsShared
 ''' One backup job's settings. Saves and loads them as tagged text and decides which folders and
 ''' files a run skips.
 ''' </summary>
+Namespace SJCopy
 Public Class clsJob
     ''' <summary>
     ''' Stays empty until SetupFilteredFolders loads it.
     ''' </summary>
     Private cExcludeFolders As New clsExcludeFolders    'Handles filters for excluded folders
-    Private mvarSourceFolder As String = ""             'Folder to copy
+    Private mvarSourceFolder As String = ""             'Folders to copy, one a line, as typed
     Private mvarDestFolder As String = ""               'Destination folder
     Private mvarFilterExcludeFolders As Boolean         'Whether this file filters out folders
     Private mvarExcludeFoldersString As String = ""     'String of ; delimited fragments to filter folder names, e.g. "Temp;EIS Client;Mini DVD"
@@ -33,14 +34,14 @@ Public Class clsJob
     ''' Date variables are substituted first, then the source folder name is added, then the path is
     ''' made absolute.
     ''' </summary>
-    Public ReadOnly Property ParsedDest() As String              'Parsed version of DestFolder - with substitutions for date vars 
+    Public ReadOnly Property ParsedDest(ByVal Source As String) As String              'Parsed version of DestFolder - with substitutions for date vars 
         Get
             Dim strResult As String = cDateSubs.ConvertMyDateVar(mvarDestFolder)
 
             ' The slash must be added before AddSourceToDest, which joins the two strings
             ' directly.
             strResult = cFile.AddSlashIfMissing(strResult)
-            strResult = AddSourceToDest(strResult)
+            strResult = AddSourceToDest(strResult, Source)
 
             'You can't save a drive as c:\folder with JOC will parse as c:\source\c:\folder.
             If IO.Path.IsPathRooted(strResult) = False Then
@@ -56,12 +57,12 @@ Public Class clsJob
     ''' <summary>
     ''' Built the same way as ParsedDest, so the source folder name is also appended here.
     ''' </summary>
-    Public ReadOnly Property ParsedDifferentialPrimary() As String              'Parsed version of DifferentialPrimaryFolder - with substitutions for date vars 
+    Public ReadOnly Property ParsedDifferentialPrimary(ByVal Source As String) As String              'Parsed version of DifferentialPrimaryFolder - with substitutions for date vars 
         Get
             Dim strResult As String = cDateSubs.ConvertMyDateVar(mvarDifferentialPrimaryFolder)
 
             strResult = cFile.AddSlashIfMissing(strResult)
-            strResult = AddSourceToDest(strResult)
+            strResult = AddSourceToDest(strResult, Source)
 
             'You can't save a drive as c:\folder with JOC will parse as c:\source\c:\folder.
             If IO.Path.IsPathRooted(strResult) = False Then
@@ -72,13 +73,34 @@ Public Class clsJob
 
         End Get
     End Property
-    Public Property SourceFolder() As String       'Folder to copy
+    Public Sub SetSource(ByVal vData As String)     'Folders to copy, one a line
+        mvarSourceFolder = vData
+    End Sub
+    Public ReadOnly Property JoinedSourceRaw() As String
         Get
-            SourceFolder = mvarSourceFolder
+            JoinedSourceRaw = mvarSourceFolder
         End Get
-        Set(ByVal vData As String)
-            mvarSourceFolder = vData
-        End Set
+    End Property
+    ''' <summary>
+    ''' The source lines, blank ones dropped, each ending with the path separator.
+    ''' </summary>
+    Public ReadOnly Property ParsedSources() As Collection
+        Get
+            ParsedSources = New Collection
+            For Each strLine As String In Split(Replace(mvarSourceFolder, vbCr, vbLf), vbLf)
+                If strLine.Trim <> "" Then ParsedSources.Add(cFile.AddSlashIfMissing(strLine.Trim))
+            Next
+        End Get
+    End Property
+    Public ReadOnly Property ParsedSource(ByVal Index As Integer) As String
+        Get
+            ParsedSource = ParsedSources(Index)
+        End Get
+    End Property
+    Public ReadOnly Property SourceCount() As Integer
+        Get
+            SourceCount = ParsedSources.Count
+        End Get
     End Property
     ''' <summary>
     ''' Write only. Read the raw value through UnparsedDestFolder and the resolved path through
@@ -341,8 +363,8 @@ Public Class clsJob
     ''' Example: last folder Docs and dest D:\Backup\ give D:\Backup\Docs\. Without the trailing
     ''' slash this would give D:\BackupDocs.
     ''' </summary>
-    Private Function AddSourceToDest(ByVal NewDest As String) As String
-        Dim strLast As String = cFile.LastFolder(mvarSourceFolder)
+    Private Function AddSourceToDest(ByVal NewDest As String, ByVal Source As String) As String
+        Dim strLast As String = cFile.LastFolder(Source)
 
         ' A blank last folder, or one holding a colon such as a drive, is never appended.
         ' Appending it would put a drive spec in the middle of the path.
@@ -431,3 +453,4 @@ Public Class clsJob
 
     End Function
 End Class
+End Namespace

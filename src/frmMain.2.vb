@@ -24,7 +24,7 @@ Partial Friend Class frmMain
 
             ' Time Remaining
             If CountDone Then
-                ETA = Timer - StartTime    'estimated time of arrival (ETA), not estimated time remaining
+                ETA = Microsoft.VisualBasic.Timer - StartTime    'estimated time of arrival (ETA), not estimated time remaining
                 ' AveETA is Static, so it survives from one run to the next. It is cleared during
                 ' the first two seconds after StartTime so an old estimate is not blended into a
                 ' new run.
@@ -312,7 +312,7 @@ Partial Friend Class frmMain
 
                 ' StartTime is taken before cleanup and counting, so the elapsed time that
                 ' ShowInfo uses includes them.
-                Me.StartTime = Timer
+                Me.StartTime = Microsoft.VisualBasic.Timer
 
                 Me.TimerShowInfo.Enabled = True
                 Me.TimerShowInfo.Interval = 250

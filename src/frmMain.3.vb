@@ -142,7 +142,7 @@ Partial Friend Class frmMain
             If (CopyRunning) Then
                 Dim nTime, nMin, nSec As Integer
                 ' finish time
-                nTime = Fix(Timer - StartTime)
+                nTime = Fix(Microsoft.VisualBasic.Timer - StartTime)
                 nMin = nTime \ 60
                 nSec = nTime - (nMin * 60)
                 ' Only a sync run has cleanup counts worth reporting, so cCleanup is read only in
