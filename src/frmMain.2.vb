@@ -290,6 +290,8 @@ Partial Friend Class frmMain
                     ' End stops the process at once, so the window is hidden and pending messages
                     ' are handled first.
                     If ExitAfterRun Then
+                        Me.UpdateLists(eListIndex.iErrors)
+                        Me.WriteErrors()
                         Me.Hide()
                         System.Windows.Forms.Application.DoEvents()
                         End
@@ -568,9 +570,8 @@ Partial Friend Class frmMain
                 ListItem.BeginUpdate()
                 S = "Adding lines"
                 Try
-                    ' Lines are moved from the front in order. Index 1 is the first item, and the
-                    ' loop leaves one item behind.
-                    Do While OtherLines(ListIndex).Count > 1
+                    ' Lines are moved from the front in order. Index 1 is the first item.
+                    Do While OtherLines(ListIndex).Count > 0
                         ListItem.Items.Add(OtherLines(ListIndex)(1))
                         OtherLines(ListIndex).Remove(1)
                     Loop

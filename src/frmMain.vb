@@ -117,6 +117,9 @@ Partial Friend Class frmMain
                 ParseCommandLine(strCommand)
                 ExitAfterRun = True
                 Me.ShowInTaskbar = False
+                ' As in the windowed start, the state is set so that the saved place read above
+                ' is kept.
+                Me.WindowState = FormWindowState.Normal
                 DoRun()
                 Exit Sub
             Else
@@ -128,6 +131,8 @@ Partial Friend Class frmMain
                 cDelay.Delay(0.75)
                 LoadForm.Hide()
                 Me.StartPosition = FormStartPosition.CenterScreen
+                ' As in the windowed start, the state is set so that the saved place read above
+                ' is kept.
                 Me.WindowState = FormWindowState.Normal
                 ' Window settings are read again after the defaults are set, so saved values
                 ' override centre screen and normal state.
