@@ -539,7 +539,8 @@ Partial Friend Class frmMain
         Catch ex As Exception
             SJVars.clsShared.cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod())
         End Try
-        ' The button label follows the copy's pause state only.
+        ' The button label follows the copy's pause state only; with no copy it stays as it is.
+        If cCopyFolder Is Nothing Then Exit Sub
         If cCopyFolder.Paused Then
             cmdPause.Text = "Resume"
         Else
