@@ -250,8 +250,12 @@ Namespace Lorbeto
             End Try
         End Function
 
+        ''' <summary>
+        ''' True when the first file was modified more than a second after the second: a copied
+        ''' time may be rounded that much by the file system (here to the microsecond).
+        ''' </summary>
         Public Function FirstFileNewer(ByVal First As String, ByVal Second As String) As Boolean
-            Return File.GetLastWriteTime(First) > File.GetLastWriteTime(Second)
+            Return (File.GetLastWriteTime(First) - File.GetLastWriteTime(Second)).TotalSeconds > 1
         End Function
 
         Public Sub SetFileDateTime(ByVal Filename As String, ByVal ModDate As Date)

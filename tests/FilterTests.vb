@@ -76,6 +76,7 @@ Public Class FilterTests
 
     <Fact>
     Public Sub NewerFilesOnlyKeepsADestinationCopyThatIsAsNew()
+        File.WriteAllText(Path.Combine(Src, "fresh.txt"), "timed by the file system")
         RunCopy(Job())
         File.WriteAllText(Path.Combine(Copied, "a.txt"), "edited in the backup")
         File.SetLastWriteTime(Path.Combine(Copied, "a.txt"), Now)
@@ -83,7 +84,7 @@ Public Class FilterTests
         File.SetLastWriteTime(Path.Combine(Copied, "noext"), Now.AddYears(-1))
         Dim J = Job()
         J.OnlyCopyNewer = True
-        RunCopy(J)
+        Assert.Equal(1, RunCopy(J).ReadTotalFilesCopied())
         Assert.Equal("edited in the backup", File.ReadAllText(Path.Combine(Copied, "a.txt")))
         Assert.Equal(File.ReadAllBytes(Path.Combine(Src, "noext")), File.ReadAllBytes(Path.Combine(Copied, "noext")))
     End Sub
@@ -136,7 +137,7 @@ Public Class FilterTests
     Public Sub DifferentialLeavesOnlyChangedFilesAndARestoreList()
         Dim Primary As String = Path.Combine(Root, "Full")
         RunCopy(NewJob(Primary, Src))
-        MakeFile(Src, "temp/t.txt", 99)
+        MakeFile(Src, "temp/t.txt", 99, -0.01)
         MakeFile(Copied, "a.txt")
         Dim J = Job()
         J.OnlyCopyNewer = True
