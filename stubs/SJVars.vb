@@ -240,24 +240,24 @@ Namespace SJVars
     ''' </summary>
     Public Class clsGetDate
         Public Function GetDate(ByVal Prompt As String, ByVal Start As Date) As Date
-            Using Frm As New Form, Cal As New MonthCalendar, OK As New Button, Cancel As New Button
+            Using Frm As New Form, Picker As New DateTimePicker, OK As New Button, Cancel As New Button
                 Frm.Text = Prompt
                 Frm.FormBorderStyle = FormBorderStyle.FixedDialog
                 Frm.StartPosition = FormStartPosition.CenterParent
-                Cal.MaxSelectionCount = 1
-                Cal.SetDate(Start)
-                Cal.Location = New Point(8, 8)
+                Picker.Format = DateTimePickerFormat.Short
+                Picker.Value = Start
+                Picker.SetBounds(8, 8, 170, 24)
                 OK.Text = "OK"
                 OK.DialogResult = DialogResult.OK
                 Cancel.Text = "Cancel"
                 Cancel.DialogResult = DialogResult.Cancel
-                OK.Location = New Point(8, Cal.Bottom + 8)
-                Cancel.Location = New Point(OK.Right + 8, OK.Top)
-                Frm.Controls.AddRange(New Control() {Cal, OK, Cancel})
+                OK.SetBounds(8, 40, 80, 26)
+                Cancel.SetBounds(98, 40, 80, 26)
+                Frm.Controls.AddRange(New Control() {Picker, OK, Cancel})
                 Frm.AcceptButton = OK
                 Frm.CancelButton = Cancel
-                Frm.ClientSize = New Size(Math.Max(Cal.Right, Cancel.Right) + 8, OK.Bottom + 8)
-                If Frm.ShowDialog() = DialogResult.OK Then Return Cal.SelectionStart.Date
+                Frm.ClientSize = New Size(186, 74)
+                If Frm.ShowDialog() = DialogResult.OK Then Return Picker.Value.Date
                 Return Date.FromOADate(0)
             End Using
         End Function
