@@ -231,9 +231,10 @@ Partial Friend Class frmMain
 #Region "Checkbox events"
     ''' <summary>
     ''' All five checkboxes run this, but only chkNewerThan is read. While it is checked, any of
-    ''' these changes resets the date to today.
+    ''' these changes resets the date to today. Mono raises only CheckedChanged when Checked is set
+    ''' from code, as DataToForm does.
     ''' </summary>
-    Private Sub chkAfter_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkNewerThan.CheckStateChanged, chkExcludeFolders.CheckStateChanged, chkExcludeFolderInFile.CheckStateChanged, chkExcludeFiles.CheckStateChanged, chkDifferential.CheckStateChanged
+    Private Sub chkAfter_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkNewerThan.CheckStateChanged, chkNewerThan.CheckedChanged, chkExcludeFolders.CheckStateChanged, chkExcludeFolderInFile.CheckStateChanged, chkExcludeFiles.CheckStateChanged, chkDifferential.CheckStateChanged
         Try
             If chkNewerThan.Checked Then
                 lblAfterDate.Visible = True
