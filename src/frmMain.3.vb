@@ -133,7 +133,8 @@ Partial Friend Class frmMain
         strPath = SJVars.clsShared.cFileSel.GetPath("", "Select a source folder to add", True)
         If strPath = "" Then Exit Sub
         ' Sources are kept one per line, so every picked folder is appended with its own line
-        ' break rather than replacing the text.
+        ' break rather than replacing the text; a typed or loaded last line gets its break first.
+        If txtSource.Text <> "" And Not txtSource.Text.EndsWith(vbLf) Then txtSource.Text &= vbCrLf
         txtSource.Text = txtSource.Text & strPath & vbCrLf
     End Sub
 

@@ -435,7 +435,7 @@ Namespace SJVars
 
         Friend Sub OpenInBrowser(ByVal Address As String)
             Try
-                Process.Start(New ProcessStartInfo(Address) With {.UseShellExecute = True})
+                Call New Lorbeto.clsFile(clsShared.cLog).RunFile(Address)
             Catch ex As Exception
                 clsShared.cLog.AddAction(ex, MethodBase.GetCurrentMethod())
             End Try

@@ -297,10 +297,15 @@ Namespace Lorbeto
         End Function
 
         ''' <summary>
-        ''' Opens a file with the desktop's default program.
+        ''' Opens a file or web address with the desktop's default program: the shell on Windows,
+        ''' xdg-open elsewhere.
         ''' </summary>
         Public Sub RunFile(ByVal Filename As String)
-            Process.Start(New ProcessStartInfo(Filename) With {.UseShellExecute = True})
+            If Path.DirectorySeparatorChar = "\"c Then
+                Process.Start(New ProcessStartInfo(Filename) With {.UseShellExecute = True})
+            Else
+                Process.Start(New ProcessStartInfo("xdg-open", """" & Filename & """") With {.UseShellExecute = False})
+            End If
         End Sub
 #End Region
     End Class
