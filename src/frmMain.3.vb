@@ -511,6 +511,9 @@ Partial Friend Class frmMain
             ' The settings are saved before quitting, because End stops the process at once, with
             ' no FormClosing or other shutdown code.
             SJVars.clsShared.cSettings.SaveSettings(SETTINGS_FILE)
+            ' As in ExitProgram, the tray icon goes first: under Mono a docked icon keeps End from
+            ' ending the process.
+            Me.NotifyIcon1.Visible = False
             Me.Hide()
         Catch ex As System.Exception
         End Try
