@@ -390,6 +390,8 @@ Partial Friend Class frmMain
                             J = InStr(I + 17, CommandString, """", CompareMethod.Binary)
                         Else
                             J = InStr(I, CommandString, " ", CompareMethod.Binary) - 1
+                            ' A value at the end of the line ends with it.
+                            If J < 0 Then J = Len(CommandString)
                         End If
                         ' When the value is quoted, B includes the closing quote, which the next
                         ' line removes.
@@ -424,6 +426,8 @@ Partial Friend Class frmMain
                             J = InStr(I + 22, CommandString, """", CompareMethod.Binary)
                         Else
                             J = InStr(I, CommandString, " ", CompareMethod.Binary) - 1
+                            ' A value at the end of the line ends with it.
+                            If J < 0 Then J = Len(CommandString)
                         End If
                         B = Mid(CommandString, I + 21, (J - (I + 21)) + 1)
                         'param = parameter removed from string
@@ -450,6 +454,7 @@ Partial Friend Class frmMain
                 A = InStr(1, CommandString, "-AFTER=", CompareMethod.Text)
                 If A > 0 Then
                     J = InStr(A, CommandString, " ") - 1
+                    If J < 0 Then J = Len(CommandString)
                     Param = Mid(CommandString, A + 7, (J - (A + 7)) + 1)
                     Me.chkNewerThan.Checked = True
                     Me.lblAfterDate.Text = cDateSubs.ShortFormatDate(Param)

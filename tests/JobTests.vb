@@ -50,9 +50,10 @@ Public Class JobTests
             Assert.True(Frm.chkIncludeExt.Checked)
             Assert.Equal("*.txt;*.doc", Frm.txtExtensions.Text)
         End Using
-        Using Frm = Parse("/src /dest")
+        Using Frm = Parse("/src /dest -DIFFERENTIALPRIMARY=/full")
             Assert.Equal("/src", Frm.txtSource.Text)
             Assert.Equal("/dest", Frm.txtDest.Text)
+            Assert.Equal("/full", Frm.txtDifferentialPrimary.Text)
             Assert.False(Frm.chkSync.Checked)
             Assert.False(Frm.chkIncludeExt.Checked)
             Assert.False(Frm.chkNewerThan.Checked)
