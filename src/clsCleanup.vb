@@ -177,7 +177,7 @@ Public Class clsCleanup
             For Each SubFolderName In WorkFolders
                 ' Pause is only checked between subfolders, so the files of the current folder are
                 ' finished before it waits.
-                While mvarPaused
+                While mvarPaused And Not StopCleanup
                     SJVars.clsShared.cDelay.DoEvents()
                 End While
 
