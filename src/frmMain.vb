@@ -206,11 +206,13 @@ Partial Friend Class frmMain
         Dim lngLoop As Integer
 
         ' The timer is stopped for the length of the tick so a slow tick cannot overlap the next
-        ' one. It is restarted only when work goes on; after an exception it stays stopped.
+        ' one. It is restarted only when work goes on, also while a stop waits for the workers;
+        ' after an exception it stays stopped.
         TimerShowInfo.Stop()
         Try
             If StopRunning Then
                 AllFinished()
+                If Running Then TimerShowInfo.Start()
                 Exit Sub
             End If
             If CountRunning = False And CopyRunning = False And CleanupRunning = False Then
