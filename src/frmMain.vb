@@ -131,8 +131,6 @@ Partial Friend Class frmMain
                 cDelay.Delay(0.75)
                 LoadForm.Hide()
                 Me.StartPosition = FormStartPosition.CenterScreen
-                ' As in the windowed start, the state is set so that the saved place read above
-                ' is kept.
                 Me.WindowState = FormWindowState.Normal
                 ' Window settings are read again after the defaults are set, so saved values
                 ' override centre screen and normal state.
