@@ -379,6 +379,7 @@ Partial Friend Class frmMain
             End If
             chkOnlyNewer.Checked = cJob.OnlyCopyNewer
             chkOverrideNoBackup.Checked = cJob.IgnoreNoBackupYCP
+            chkCountSource.Checked = cJob.DoCount
 
             txtExcludeFolderFile.Text = cJob.ExcludeFoldersFile.Trim()
             ' Each folder-exclusion checkbox is worked out from whether its own text is present,

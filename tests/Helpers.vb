@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -71,6 +72,22 @@ Friend Module Helpers
             Return -1
         End Using
     End Function
+
+    ''' <summary>
+    ''' Calls a private member of frmMain, as its own handlers and menus call it.
+    ''' </summary>
+    Public Function CallPrivate(ByVal Frm As frmMain, ByVal Name As String, ParamArray Args() As Object) As Object
+        Return GetType(frmMain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Frm, Args)
+    End Function
+
+    ''' <summary>
+    ''' Sets a private field of frmMain; a WithEvents field is a property, which hooks its handlers.
+    ''' </summary>
+    Public Sub SetPrivate(ByVal Frm As frmMain, ByVal Name As String, ByVal Value As Object)
+        Dim Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim Prop As PropertyInfo = GetType(frmMain).GetProperty(Name, Flags)
+        If Prop IsNot Nothing Then Prop.SetValue(Frm, Value) Else GetType(frmMain).GetField(Name, Flags).SetValue(Frm, Value)
+    End Sub
 
     Public Function SettingsFolder(ByVal ConfigHome As String) As String
         Return Path.Combine(ConfigHome, "yCopy2")

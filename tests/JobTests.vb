@@ -1,36 +1,55 @@
-Imports System.Reflection
+Imports System.Linq
+Imports System.Windows.Forms
 Imports yCopy2.SJCopy
 
 ''' <summary>
-''' Job files (clsJob.DataAsXML and CreateFromXML) and frmMain.ParseCommandLine.
+''' Job files saved and loaded through frmMain, and frmMain.ParseCommandLine.
 ''' </summary>
 Public Class JobTests
+    ''' <summary>
+    ''' The boxes of the window that make a job: those FormToData reads and DataToForm sets.
+    ''' </summary>
+    Private Shared Function JobBoxes(ByVal Frm As frmMain) As Control()
+        Return {Frm.txtSource, Frm.txtDest, Frm.lblAfterDate, Frm.txtExcludeFolderFile, Frm.txtExcludeFolders, Frm.txtExtensions, Frm.txtExcludeExt, Frm.txtDifferentialPrimary,
+            Frm.chkSync, Frm.chkNewerThan, Frm.chkOnlyNewer, Frm.chkOverrideNoBackup, Frm.chkExcludeFolderInFile, Frm.chkExcludeFolders, Frm.chkIncludeExt, Frm.chkExcludeExt, Frm.chkDifferential, Frm.chkCountSource}
+    End Function
+
+    Private Shared Function Shown(ByVal Frm As frmMain) As String()
+        Return JobBoxes(Frm).Select(Function(C) If(TypeOf C Is CheckBox, CStr(CType(C, CheckBox).Checked), C.Text)).ToArray()
+    End Function
+
     <Fact>
-    Public Sub SavedJobLoadsBackTheSame()
-        Dim Job = NewJob("/backup/%DATE%", "/data/One <&>", "/data/Two")
-        Job.Sync = True
-        Job.FilterIncludeExt = True
-        Job.IncludeExt = "*.txt;*.doc"
-        Job.FilterExcludeFolders = True
-        Job.ExcludeFoldersString = "temp;obj"
-        Job.FilterDate = True
-        Job.AfterDate = New Date(2024, 3, 5)
-        Job.Differential = True
-        Job.DifferentialPrimaryFolder = "/full"
-
-        Dim Loaded As New clsJob
-        Assert.True(Loaded.CreateFromXML(Job.DataAsXML()))
-
-        Assert.Equal(Job.DataAsXML(), Loaded.DataAsXML())
-        Assert.Equal(2, Loaded.SourceCount)
-        Assert.Equal("/data/One <&>/", Loaded.ParsedSource(1))
-        Assert.True(Loaded.Sync)
-        Assert.Equal(New Date(2024, 3, 5), Loaded.AfterDate)
+    Public Sub SavedJobLoadsBackIntoEveryBox()
+        Dim JobFile As String = Path.Combine(NewFolder(), "My Job.yCopy2")
+        Dim Saved As String()
+        Using Frm As New frmMain
+            Dim Job As New clsJob
+            SetPrivate(Frm, "cJob", Job)
+            For Each Box In JobBoxes(Frm).OfType(Of CheckBox)()
+                Box.Checked = True
+            Next
+            Frm.txtSource.Text = "/data/One <&>" & vbCrLf & "/data/Two"
+            Frm.txtDest.Text = "/backup/%DATE%/"
+            Frm.lblAfterDate.Text = New Date(2024, 3, 5)
+            Frm.txtExcludeFolderFile.Text = "/names.txt"
+            Frm.txtExcludeFolders.Text = "temp;obj"
+            Frm.txtExtensions.Text = "*.txt;*.doc"
+            Frm.txtExcludeExt.Text = "*.tmp"
+            Frm.txtDifferentialPrimary.Text = "/full"
+            Saved = Shown(Frm)
+            CallPrivate(Frm, "FormToData")
+            File.WriteAllText(JobFile, Job.DataAsXML())
+        End Using
+        Using Frm As New frmMain
+            SetPrivate(Frm, "cJob", New clsJob)
+            CallPrivate(Frm, "LoadJob", JobFile)
+            Assert.Equal(Saved, Shown(Frm))
+        End Using
     End Sub
 
     Private Function Parse(ByVal CommandLine As String) As frmMain
         Dim Frm As New frmMain
-        GetType(frmMain).GetMethod("ParseCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Frm, {CommandLine})
+        CallPrivate(Frm, "ParseCommandLine", CommandLine)
         Return Frm
     End Function
 

@@ -1,7 +1,7 @@
 Imports yCopy2.SJCopy
 
 ''' <summary>
-''' The program as its users start it: yCopy2.exe, with and without a command line.
+''' The program as its users start it, yCopy2.exe with and without a command line, and close its window.
 ''' </summary>
 Public Class ProgramTests
     <Fact>
@@ -57,5 +57,19 @@ Public Class ProgramTests
         Assert.Single(Logs)
         Assert.Contains("Source folder " & Path.Combine(Root, "Missing") & "/ not found.", File.ReadAllText(Logs(0)))
         Assert.False(Directory.Exists(Path.Combine(Root, "Dest")))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowDuringARunOnlyHidesIt()
+        Dim Frm As New frmMain
+        ' A handle without Show, which would load the form with the test host's command line.
+        Assert.NotEqual(IntPtr.Zero, Frm.Handle)
+        SetPrivate(Frm, "Running", True)
+        Frm.Close()
+        Assert.False(Frm.IsDisposed)
+        Assert.False(Frm.Visible)
+        SetPrivate(Frm, "Running", False)
+        Frm.Close()
+        Assert.True(Frm.IsDisposed)
     End Sub
 End Class
