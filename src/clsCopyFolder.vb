@@ -53,11 +53,11 @@ Class clsXcopy
         ReadTotalFilesCopied = mVarCopyCount
     End Function
     Public Function ReadCacheUse() As Integer
-        ReadCacheUse = CInt(CurrentCacheUse)
+        ' In kb, as ReadMaxCache, so a CacheMem setting past 2147 mb still fits an Integer.
+        ReadCacheUse = CInt(CurrentCacheUse \ 1000)
     End Function
     Public Function ReadMaxCache() As Integer
-        ' CacheMem_MB holds bytes, so CInt overflows once the CacheMem setting passes 2147.
-        ReadMaxCache = CInt(CacheMem_MB)
+        ReadMaxCache = CInt(CacheMem_MB \ 1000)
     End Function
     Public Function ReadLoadedCount() As Integer
         ReadLoadedCount = LoadedCount
@@ -143,13 +143,13 @@ E:
     Private Sub WriteRecovery()
         RecoveryFile = IO.Path.Combine(cJob.ParsedDest(CurrentSource), "HowToRestore.txt")
 
-        'If all goes well there will be no recovery file left
-        cFile.EraseFile(RecoveryFile)
-        ' Both old forms are erased first, so a stopped run leaves no instructions and a finished
-        ' run leaves only this run's.
-        cFile.EraseFile(cFile.FileWithoutExt(RecoveryFile) & ".zip")
+        ' A stopped run that took no file out of this destination keeps the last run's
+        ' instructions; else both old forms are erased, and only this run's are left.
+        If Not mvarStopCopy Or colRecovery.Count > 0 Then
+            'If all goes well there will be no recovery file left
+            cFile.EraseFile(RecoveryFile)
+            cFile.EraseFile(cFile.FileWithoutExt(RecoveryFile) & ".zip")
 
-        If Not mvarStopCopy Then
             'Write the Recovery Instructions file
             Dim sbWrite As New StringBuilder
             Try
@@ -253,9 +253,8 @@ E:
                         'failed
                         CopyFolderRecursed = False
                         If mvarStopCopy = False Then RaiseEvent ErrorRpt("Error copying " & CStr(sDirectory), New IO.IOException("The folder was not copied in full."))
-                        ' The first failed subfolder abandons its remaining siblings, and False
+                        ' A failed subfolder is reported and its siblings are still copied; False
                         ' propagates to every ancestor.
-                        Exit Function
                     End If
                     mvarFoldersProcessed += 1
                     If mvarStopCopy Then Exit Function
@@ -266,7 +265,7 @@ E:
             CopyFolderRecursed = True
 
         Catch ex As Exception
-            ' An exception leaves the result False, which stops the parent's sibling loop.
+            ' An exception leaves the result False, which the parent reports.
             clsShared.cLog.AddAction(ex, MethodBase.GetCurrentMethod())
         End Try
     End Function
@@ -417,6 +416,7 @@ E:
 
 E:
         clsShared.cLog.AddAction(Err, MethodBase.GetCurrentMethod)
+        XCopy = False
         Resume Next
         Exit Function
 

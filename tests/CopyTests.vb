@@ -33,6 +33,19 @@ Public Class CopyTests
                 Assert.Equal(File.GetLastWriteTime(Path.Combine(Src, Name)), File.GetLastWriteTime(Path.Combine(Copied, Name)))
             Next
         Next
+
+        ' A subfolder that can't be made in the destination is reported; its siblings are copied.
+        Dim Src3 As String = Path.Combine(Root, "Mixed")
+        MakeFile(Src3, "a/x.txt")
+        MakeFile(Src3, "b/y.txt")
+        MakeFile(Src3, "c/z.txt")
+        MakeFile(Path.Combine(Dest, "Mixed"), "b")
+        Dim Errors As Integer = 0
+        Copy = New clsXcopy
+        AddHandler Copy.ErrorRpt, Sub(Text As String, Ex As Exception) Interlocked.Increment(Errors)
+        RunCopy(NewJob(Dest, Src3), Copy)
+        Assert.Equal({"a/x.txt", "b", "c/z.txt"}, Tree(Path.Combine(Dest, "Mixed")))
+        Assert.True(Errors > 0)
     End Sub
 
     <Fact>
@@ -99,7 +112,7 @@ Public Class CopyTests
         Try
             Dim Copy = RunCopy(NewJob(Path.Combine(Root, "Dest"), Path.Combine(Root, "Src")))
             Assert.Equal(3, Copy.ReadMaxCount())
-            Assert.Equal(2000000, Copy.ReadMaxCache())
+            Assert.Equal(2000, Copy.ReadMaxCache())
         Finally
             cSettings.sSet("CacheCount", DEFAULT_CACHE_COUNT)
             cSettings.sSet("CacheMem", DEFAULT_CACHE_SIZE_MB)
