@@ -76,7 +76,9 @@ Public Class clsCleanup
         Next
     End Sub
 
-    Private Sub BGWork_Done()
+    Private Sub BGWork_Done(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        ' An exception that ended the worker counts as a failed cleanup.
+        If e.Error IsNot Nothing Then CleanupSuccessful = False
         ' A stopped run always ends unsuccessful, but no error report is raised for it; only a run
         ' that finished without stopping reports errors.
         If Not StopCleanup Then
@@ -96,8 +98,8 @@ Public Class clsCleanup
     End Sub
 
     Private Function EraseStaleFilesRecursed(ByVal OriginalFolder As String, ByVal BackupFolder As String) As Boolean
-        ' Any runtime error below is reported and execution resumes at the statement after the
-        ' failing one, so the function carries on with the remaining items.
+        ' Any runtime error below is reported, fails the result, and execution resumes at the
+        ' statement after the failing one, so the function carries on with the remaining items.
         On Error GoTo EraseStaleFilesError
         Dim BackupFile As String, SubFolderName As String
         Dim ExcludeFolder As Boolean, WorkFolders As New Collection
@@ -211,6 +213,7 @@ Public Class clsCleanup
         Exit Function
 EraseStaleFilesError:
         RaiseEvent ErrorRpt("Erase stale files: " & Err.Description & " (" & Err.Number & ")")
+        EraseStaleFilesRecursed = False
         Resume Next
     End Function
 
@@ -267,6 +270,7 @@ EraseStaleFilesError:
         Exit Function
 RecursiveDeleteError:
         RaiseEvent ErrorRpt("Recursive delete folder: " & Err.Description & " (" & Err.Number & ")")
+        RecursiveDeleteFolder = False
         Resume Next
     End Function
 

@@ -242,7 +242,7 @@ Public Class clsJob
         mvarFilterExcludeExt = False
         mvarFilterIncludeExt = False
         mvarDifferential = False
-        mvarIncludeExt = False
+        mvarIncludeExt = ""
         mvarExcludeFoldersString = ""
         mvarDifferentialPrimaryFolder = ""
         mvarOnlyCopyNewer = False
@@ -425,10 +425,9 @@ Public Class clsJob
             'Have to deal with empty extensions
             blnResult = False
         Else
-            ' Plain substring test on the whole list, not per entry. With "mp3;gif" the extensions
-            ' "p3", "mp" and "if" also match. Case is ignored on both sides, and an empty list
-            ' excludes nothing.
-            blnResult = mvarExcludeExt.ToLower.Contains(cFile.ExtOnly(FullFilename).ToLower)
+            ' Each ";" entry is one whole extension, as "mp3;gif" or "*.mp3;*.gif". Case is
+            ' ignored, and an empty list excludes nothing.
+            blnResult = Array.Exists(mvarExcludeExt.ToLower.Split(";"c), Function(E) E.Trim.TrimStart("*"c, "."c) = cFile.ExtOnly(FullFilename).ToLower)
         End If
 
         ExcludeThisExtension = blnResult
@@ -444,9 +443,9 @@ Public Class clsJob
             'Have to deal with empty extensions
             blnResult = False
         Else
-            ' Same substring rule as ExcludeThisExtension, so "mp3;gif" also lets "p3" or "gif"
-            ' fragments through. With the filter on and an empty list, no file passes.
-            blnResult = mvarIncludeExt.ToLower.Contains(cFile.ExtOnly(FullFilename).ToLower)
+            ' Same entry rule as ExcludeThisExtension. With the filter on and an empty list, no
+            ' file passes.
+            blnResult = Array.Exists(mvarIncludeExt.ToLower.Split(";"c), Function(E) E.Trim.TrimStart("*"c, "."c) = cFile.ExtOnly(FullFilename).ToLower)
         End If
 
         IncludeThisExtension = blnResult

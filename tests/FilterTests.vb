@@ -41,6 +41,10 @@ Public Class FilterTests
         J.ExcludeExt = "bak;doc"
         RunCopy(J)
         Assert.Equal({"a.txt", "keep/k.txt", "noext", "objects/o.txt", "temp/t.txt"}, Tree(Path.Combine(Root, "Dest2", "Src")))
+        ' The job's own rule takes whole entries, not a part of one or of two joined.
+        Assert.True(J.ExcludeThisExtension("x.DOC"))
+        Assert.False(J.ExcludeThisExtension("x.oc"))
+        Assert.False(J.ExcludeThisExtension("x.k;d"))
     End Sub
 
     <Fact>
@@ -109,6 +113,19 @@ Public Class FilterTests
         Assert.Equal({"a.txt"}, Tree(Copied))
         Assert.Equal(3, Cleanup.ReadProcessedFileCount())
         Assert.Equal(2, Cleanup.ReadProcessedFolderCount())
+
+        ' Stop ends a cleanup that is paused.
+        Dim Paused As Boolean
+        AddHandler Cleanup.DoingFolder, Sub(F As String)
+                                            If Not Paused Then Cleanup.PauseUnpause()
+                                            Paused = True
+                                        End Sub
+        Done.Reset()
+        Cleanup.DoCleanup(J)
+        Thread.Sleep(500)
+        Cleanup.StopNow()
+        Assert.True(Done.WaitOne(30000))
+        Assert.False(Cleanup.CleanupSuccessful)
     End Sub
 
     <Fact>
