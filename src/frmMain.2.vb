@@ -26,8 +26,8 @@ Partial Friend Class frmMain
             If CountDone Then
                 ETA = Microsoft.VisualBasic.Timer - StartTime    'estimated time of arrival (ETA), not estimated time remaining
                 ' AveETA is Static, so it survives from one run to the next. It is cleared during
-                ' the first two seconds after StartTime so an old estimate is not blended into a
-                ' new run.
+                ' the first two seconds after StartTime, and until the count is done, so an old
+                ' estimate is not blended into a new run.
                 If ETA < 2 Then
                     AveETA = 0
                 End If
@@ -111,6 +111,8 @@ Partial Friend Class frmMain
                         cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
                     End Try
                 End If
+            Else
+                AveETA = 0
             End If
 
             ' Cache

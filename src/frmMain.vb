@@ -162,21 +162,21 @@ Partial Friend Class frmMain
             Else
                 ListBox = List(ListIndex)
                 Try
-                    Dim bm As New Bitmap(100, 100)
-                    Dim gr As Graphics = Graphics.FromImage(bm)
+                    Using bm As New Bitmap(100, 100), gr As Graphics = Graphics.FromImage(bm)
 
-                    Try
-                        If ListBox Is Nothing Then Exit Sub
-                        ' Lines holds the pixel height of one text line, measured on a sample
-                        ' string in the list's font. The bitmap only supplies a Graphics to
-                        ' measure with. A measuring failure is swallowed and leaves the earlier
-                        ' cap as it was.
-                        Lines = CInt(gr.MeasureString("tj|ksltjjm", ListBox.Font).Height)
-                        MaxListItems(ListIndex) = CInt(ListBox.Height / Lines)
-                        If MaxListItems(ListIndex) < 4 Then MaxListItems(ListIndex) = 4
-                    Catch ex As Exception
+                        Try
+                            If ListBox Is Nothing Then Exit Sub
+                            ' Lines holds the pixel height of one text line, measured on a sample
+                            ' string in the list's font. The bitmap only supplies a Graphics to
+                            ' measure with. A measuring failure is swallowed and leaves the earlier
+                            ' cap as it was.
+                            Lines = CInt(gr.MeasureString("tj|ksltjjm", ListBox.Font).Height)
+                            MaxListItems(ListIndex) = CInt(ListBox.Height / Lines)
+                            If MaxListItems(ListIndex) < 4 Then MaxListItems(ListIndex) = 4
+                        Catch ex As Exception
 
-                    End Try
+                        End Try
+                    End Using
                 Catch ex As Exception
 
                 End Try

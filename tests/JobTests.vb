@@ -77,5 +77,13 @@ Public Class JobTests
             Assert.False(Frm.chkIncludeExt.Checked)
             Assert.False(Frm.chkNewerThan.Checked)
         End Using
+        Using Frm = Parse("/src /dest -EXCLUDEFOLDERS=/names.txt")
+            Assert.Equal("/dest", Frm.txtDest.Text)
+            Assert.Equal("/names.txt", Frm.txtExcludeFolderFile.Text)
+        End Using
+        Using Frm = Parse("/src /dest -AFTER=2024-03-05")
+            Assert.Equal("/dest", Frm.txtDest.Text)
+            Assert.Equal(New Date(2024, 3, 5), DateValue(Frm.lblAfterDate.Text))
+        End Using
     End Sub
 End Class
