@@ -99,8 +99,9 @@ Class clsXcopy
         ' Setting × 1000 gives a byte count compared with lFileSize, e.g. the default 65 gives
         ' 65,000 bytes.
         MaxCacheFileSize_KB = CLng(clsShared.cSettings.sGet("MaxCacheFileSize", 65) * 1000)
-        ' Default 16 gives a 16,000,000-byte cache budget.
-        CacheMem_MB = CLng(clsShared.cSettings.sGet("CacheMem", 16) * 1000000)
+        ' Default 16 gives a 16,000,000-byte cache budget; the setting is widened first, so the
+        ' dialog's largest value does not overflow an Integer.
+        CacheMem_MB = CLng(clsShared.cSettings.sGet("CacheMem", 16)) * 1000000
 
         'Run the copy process in background worker to avoid GUI lock up
         Dim bgWork As New BackgroundWorker

@@ -98,7 +98,7 @@ Public Class CopyTests
         Using Frm As New frmSettings
             Assert.Equal(DEFAULT_CACHE_COUNT, CInt(Frm.nudCacheCount.Value))
             Frm.nudCacheCount.Value = 3
-            Frm.nudCacheMem.Value = 2
+            Frm.nudCacheMem.Value = 3000
             AddHandler Frm.Shown, Sub() Frm.cmdOK.PerformClick()
             Assert.Equal(Windows.Forms.DialogResult.OK, Frm.ShowDialog())
         End Using
@@ -112,7 +112,7 @@ Public Class CopyTests
         Try
             Dim Copy = RunCopy(NewJob(Path.Combine(Root, "Dest"), Path.Combine(Root, "Src")))
             Assert.Equal(3, Copy.ReadMaxCount())
-            Assert.Equal(2000, Copy.ReadMaxCache())
+            Assert.Equal(3000000, Copy.ReadMaxCache())
         Finally
             cSettings.sSet("CacheCount", DEFAULT_CACHE_COUNT)
             cSettings.sSet("CacheMem", DEFAULT_CACHE_SIZE_MB)
