@@ -32,8 +32,8 @@ Class clsXcopy
     Dim mvarPaused As Boolean
     Dim CurrentSource As String
     Dim CacheCount As Integer
-    Dim MaxCacheFileSize_KB As Long
-    Dim CacheMem_MB As Long
+    Dim MaxCacheFileBytes As Long
+    Dim CacheMemBytes As Long
     Dim CurrentCacheUse As Long
     Dim LoadedCount As Integer
 
@@ -57,7 +57,7 @@ Class clsXcopy
         ReadCacheUse = CInt(CurrentCacheUse \ 1000)
     End Function
     Public Function ReadMaxCache() As Integer
-        ReadMaxCache = CInt(CacheMem_MB \ 1000)
+        ReadMaxCache = CInt(CacheMemBytes \ 1000)
     End Function
     Public Function ReadLoadedCount() As Integer
         ReadLoadedCount = LoadedCount
@@ -95,13 +95,13 @@ Class clsXcopy
         mvarFilesProcessed = 0
         mvarFoldersProcessed = 0
         mVarCopyCount = 0
-        CacheCount = CInt(clsShared.cSettings.sGet("CacheCount", 250))
+        CacheCount = clsShared.cSettings.sGet("CacheCount", DEFAULT_CACHE_COUNT)
         ' Setting × 1000 gives a byte count compared with lFileSize, e.g. the default 65 gives
         ' 65,000 bytes.
-        MaxCacheFileSize_KB = CLng(clsShared.cSettings.sGet("MaxCacheFileSize", 65) * 1000)
+        MaxCacheFileBytes = clsShared.cSettings.sGet("MaxCacheFileSize", DEFAULT_MAX_FILE_SIZE_KB) * 1000
         ' Default 16 gives a 16,000,000-byte cache budget; the setting is widened first, so the
         ' dialog's largest value does not overflow an Integer.
-        CacheMem_MB = CLng(clsShared.cSettings.sGet("CacheMem", 16)) * 1000000
+        CacheMemBytes = CLng(clsShared.cSettings.sGet("CacheMem", DEFAULT_CACHE_SIZE_MB)) * 1000000
 
         'Run the copy process in background worker to avoid GUI lock up
         Dim bgWork As New BackgroundWorker
@@ -248,12 +248,12 @@ E:
                 For Each sDirectory As String In AllFolders
                     ' Paths are joined by plain concatenation, so the separator must come with the
                     ' FillFolders entries or the folder arguments.
-                    If CopyFolderRecursed(SourceFolder & CStr(sDirectory), DestFolder & CStr(sDirectory)) Then
+                    If CopyFolderRecursed(SourceFolder & sDirectory, DestFolder & sDirectory) Then
                         'success / all good
                     Else
                         'failed
                         CopyFolderRecursed = False
-                        If mvarStopCopy = False Then RaiseEvent ErrorRpt("Error copying " & CStr(sDirectory), New IO.IOException("The folder was not copied in full."))
+                        If mvarStopCopy = False Then RaiseEvent ErrorRpt("Error copying " & sDirectory, New IO.IOException("The folder was not copied in full."))
                         ' A failed subfolder is reported and its siblings are still copied; False
                         ' propagates to every ancestor.
                     End If
@@ -289,7 +289,7 @@ E:
         Dim AmountDeleted As Integer = 0
         Dim FilesTotal As Integer = AllFiles.Count
 
-        Dim MaxVirtualMem As Long = CacheMem_MB
+        Dim MaxVirtualMem As Long = CacheMemBytes
 
         Dim sFilename As String
 
@@ -359,7 +359,7 @@ E:
             Else
                 ' Folders of 3 or fewer files, and files at or above the threshold (65,000 bytes
                 ' by default), skip the cache.
-                If FilesTotal <= 3 Or SourceFile.lFileSize >= Me.MaxCacheFileSize_KB Then
+                If FilesTotal <= 3 Or SourceFile.lFileSize >= Me.MaxCacheFileBytes Then
 
                     'Copy by single file call (no cache)
                     RaiseEvent Progress("Copying " & sFilename)
@@ -386,7 +386,7 @@ E:
                     If SourceFile.LoadContent Then
                         ActualFiles.Add(SourceFile)
                         CurrentCacheUse += SourceFile.lFileSize
-                        MaxVirtualMem = CacheMem_MB - CurrentCacheUse
+                        MaxVirtualMem = CacheMemBytes - CurrentCacheUse
                         RaiseEvent Progress("Read " & SourceFile.strFilenameOnly)
                         LoadedCount += 1
                         SJVars.clsShared.cDelay.RegularDoEvents()
