@@ -33,7 +33,7 @@ Partial Class frmMain
     Friend WithEvents YCopy2HomePageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cmdPickDest As System.Windows.Forms.Button
-    Friend WithEvents cmdPicSource As System.Windows.Forms.Button
+    Friend WithEvents cmdPickSource As System.Windows.Forms.Button
     Friend WithEvents HelpFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HintsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -98,7 +98,7 @@ Partial Class frmMain
     Private StopRunning As Boolean
     Private StartTime As Single
     Private ExitAfterRun As Boolean
-    Private SETTINGS_FILE As String
+    Private SettingsFile As String
     Private SuppressChange As Boolean = True
     Private List(4) As System.Windows.Forms.ListBox
     Private FirstLines(4) As Collection

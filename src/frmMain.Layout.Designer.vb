@@ -47,7 +47,7 @@ Partial Class frmMain
         Me.Label8 = New System.Windows.Forms.Label
         Me.cmdPickDest = New System.Windows.Forms.Button
         Me.chkSync = New System.Windows.Forms.CheckBox
-        Me.cmdPicSource = New System.Windows.Forms.Button
+        Me.cmdPickSource = New System.Windows.Forms.Button
         Me.chkCountSource = New System.Windows.Forms.CheckBox
         Me.TabFilter = New System.Windows.Forms.TabPage
         Me.chkIncludeExt = New System.Windows.Forms.CheckBox
@@ -539,7 +539,7 @@ Partial Class frmMain
         Me.TabJobSettings.Controls.Add(Me.chkOnlyNewer)
         Me.TabJobSettings.Controls.Add(Me.cmdPickDest)
         Me.TabJobSettings.Controls.Add(Me.chkSync)
-        Me.TabJobSettings.Controls.Add(Me.cmdPicSource)
+        Me.TabJobSettings.Controls.Add(Me.cmdPickSource)
         Me.TabJobSettings.Controls.Add(Me.txtDest)
         Me.TabJobSettings.Controls.Add(Me.Label2)
         Me.TabJobSettings.Controls.Add(Me.txtSource)
@@ -634,14 +634,14 @@ Partial Class frmMain
         Me.chkSync.TextAlign = System.Drawing.ContentAlignment.TopRight
         Me.chkSync.UseVisualStyleBackColor = True
         '
-        'cmdPicSource
+        'cmdPickSource
         '
-        Me.cmdPicSource.Location = New System.Drawing.Point(626, 17)
-        Me.cmdPicSource.Name = "cmdPicSource"
-        Me.cmdPicSource.Size = New System.Drawing.Size(31, 23)
-        Me.cmdPicSource.TabIndex = 26
-        Me.cmdPicSource.Text = "..."
-        Me.cmdPicSource.UseVisualStyleBackColor = True
+        Me.cmdPickSource.Location = New System.Drawing.Point(626, 17)
+        Me.cmdPickSource.Name = "cmdPickSource"
+        Me.cmdPickSource.Size = New System.Drawing.Size(31, 23)
+        Me.cmdPickSource.TabIndex = 26
+        Me.cmdPickSource.Text = "..."
+        Me.cmdPickSource.UseVisualStyleBackColor = True
         '
         'chkCountSource
         '

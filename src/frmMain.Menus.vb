@@ -65,7 +65,7 @@ Partial Friend Class frmMain
             If frmSettings.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' Settings are written to disk only when the dialog returns OK. Cancelling leaves
                 ' the settings file as it was.
-                SJVars.clsShared.cSettings.SaveSettings(SETTINGS_FILE)
+                SJVars.clsShared.cSettings.SaveSettings(SettingsFile)
             End If
         Catch ex As Exception
             SJVars.clsShared.cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod())
@@ -99,7 +99,7 @@ Partial Friend Class frmMain
         SJVars.clsShared.cWWW.VisitLorbetoCom("yCopy2.html")
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExit.Click
+    Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         ExitProgram()
     End Sub
 
@@ -127,7 +127,7 @@ Partial Friend Class frmMain
         txtDest.Text = strPath
     End Sub
 
-    Private Sub cmdPicSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPicSource.Click
+    Private Sub cmdPicSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPickSource.Click
 
         Dim strPath As String
         strPath = SJVars.clsShared.cFileSel.GetPath("", "Select a source folder to add", True)
@@ -511,7 +511,7 @@ Partial Friend Class frmMain
         Try
             ' The settings are saved before quitting, because End stops the process at once, with
             ' no FormClosing or other shutdown code.
-            SJVars.clsShared.cSettings.SaveSettings(SETTINGS_FILE)
+            SJVars.clsShared.cSettings.SaveSettings(SettingsFile)
             ' As in ExitProgram, the tray icon goes first: under Mono a docked icon keeps End from
             ' ending the process.
             Me.NotifyIcon1.Visible = False

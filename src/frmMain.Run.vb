@@ -10,8 +10,8 @@ Partial Friend Class frmMain
     '===========================================================================================
     Private Sub ShowInfo()
         '===========================================================================================
-        Static AveETA As Integer
-        Dim ETA As Double
+        Static AveRemTime As Integer
+        Dim Elapsed As Double
         Dim DriveLetter As String
         Dim Space As Decimal
         Dim EstRem As String
@@ -24,12 +24,12 @@ Partial Friend Class frmMain
 
             ' Time Remaining
             If CountDone Then
-                ETA = Microsoft.VisualBasic.Timer - StartTime    'estimated time of arrival (ETA), not estimated time remaining
-                ' AveETA is Static, so it survives from one run to the next. It is cleared during
-                ' the first two seconds after StartTime, and until the count is done, so an old
-                ' estimate is not blended into a new run.
-                If ETA < 2 Then
-                    AveETA = 0
+                Elapsed = Microsoft.VisualBasic.Timer - StartTime
+                ' AveRemTime is Static, so it survives from one run to the next. It is cleared
+                ' during the first two seconds after StartTime, and until the count is done, so an
+                ' old estimate is not blended into a new run.
+                If Elapsed < 2 Then
+                    AveRemTime = 0
                 End If
                 ' Show free space
                 If InStr(txtDest.Text, "\\") > 0 Then
@@ -73,21 +73,21 @@ Partial Friend Class frmMain
                             FilePercent = cCopyFolder.FileCount / TotalFileCount
                             If FilePercent > 0.01 Then
                                 'Estimated remaining seconds
-                                RemTime = (ETA / FilePercent) - ETA
-                                If AveETA > 0 Then
+                                RemTime = (Elapsed / FilePercent) - Elapsed
+                                If AveRemTime > 0 Then
                                     ' The new estimate counts one quarter and the previous three
                                     ' quarters, to steady the display. With 180 new and 200
                                     ' previous, the result is (180 + 3*200) / 4 = 195.
-                                    RemTime = (RemTime + 3 * AveETA) / 4
+                                    RemTime = (RemTime + 3 * AveRemTime) / 4
                                 End If
-                                ' The floor of 1 keeps AveETA above zero, so smoothing stays on
+                                ' The floor of 1 keeps AveRemTime above zero, so smoothing stays on
                                 ' for the next tick.
                                 If RemTime < 1 Then
                                     RemTime = 1
                                 End If
-                                AveETA = CInt(RemTime)
-                                ' Between 1% and 5% done, the estimate is only built up in AveETA
-                                ' and not shown. Below 1% nothing is estimated.
+                                AveRemTime = CInt(RemTime)
+                                ' Between 1% and 5% done, the estimate is only built up in
+                                ' AveRemTime and not shown. Below 1% nothing is estimated.
                                 If FilePercent > 0.05 Then
                                     ' Above 120 s the value is shown in whole minutes, cut off
                                     ' rather than rounded: 195 s shows as 3 minutes.
@@ -112,7 +112,7 @@ Partial Friend Class frmMain
                     End Try
                 End If
             Else
-                AveETA = 0
+                AveRemTime = 0
             End If
 
             ' Cache
@@ -626,7 +626,7 @@ Partial Friend Class frmMain
             Me.TimerShowInfo.Stop()
 
             cSettings.StoreWindowSettings("Main", Me)
-            cSettings.SaveSettings(SETTINGS_FILE)
+            cSettings.SaveSettings(SettingsFile)
 
             cLog.AddAction("Removing system tray icon", "", "") ' debug
             ' The tray icon is hidden before the process ends so it does not stay in the tray.

@@ -73,9 +73,9 @@ Partial Friend Class frmMain
             cLog.LogEvent("yCopy started", True)
 
             cJob = New SJCopy.clsJob
-            SETTINGS_FILE = System.IO.Path.Combine(DataPath, "settings.ini")
+            SettingsFile = System.IO.Path.Combine(DataPath, "settings.ini")
 
-            cSettings.LoadSettings(SETTINGS_FILE)
+            cSettings.LoadSettings(SettingsFile)
             cSettings.ReadWindowSettings("Main", Me, True)
 
             LoadForm = New Lorbeto.frmSplash(My.Resources.yCopy2Splash)
@@ -153,7 +153,7 @@ Partial Friend Class frmMain
         'Purpose    : Find how many lines can fit in a listbox
         'Inputs     : Listindex, index of listbox to check
         'Outputs    : Saves count
-        Dim Lines As Integer
+        Dim LineHeight As Integer
         Dim ListBox As ListBox
 
         Try
@@ -166,12 +166,11 @@ Partial Friend Class frmMain
 
                         Try
                             If ListBox Is Nothing Then Exit Sub
-                            ' Lines holds the pixel height of one text line, measured on a sample
-                            ' string in the list's font. The bitmap only supplies a Graphics to
-                            ' measure with. A measuring failure is swallowed and leaves the earlier
-                            ' cap as it was.
-                            Lines = CInt(gr.MeasureString("tj|ksltjjm", ListBox.Font).Height)
-                            MaxListItems(ListIndex) = CInt(ListBox.Height / Lines)
+                            ' The height of one text line is measured on a sample string in the
+                            ' list's font. The bitmap only supplies a Graphics to measure with. A
+                            ' measuring failure is swallowed and leaves the earlier cap as it was.
+                            LineHeight = CInt(gr.MeasureString("tj|ksltjjm", ListBox.Font).Height)
+                            MaxListItems(ListIndex) = CInt(ListBox.Height / LineHeight)
                             If MaxListItems(ListIndex) < 4 Then MaxListItems(ListIndex) = 4
                         Catch ex As Exception
 
@@ -234,7 +233,7 @@ Partial Friend Class frmMain
     ''' these changes resets the date to today. Mono raises only CheckedChanged when Checked is set
     ''' from code, as DataToForm does.
     ''' </summary>
-    Private Sub chkAfter_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkNewerThan.CheckStateChanged, chkNewerThan.CheckedChanged, chkExcludeFolders.CheckStateChanged, chkExcludeFolderInFile.CheckStateChanged, chkExcludeFiles.CheckStateChanged, chkDifferential.CheckStateChanged
+    Private Sub chkNewerThan_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkNewerThan.CheckStateChanged, chkNewerThan.CheckedChanged, chkExcludeFolders.CheckStateChanged, chkExcludeFolderInFile.CheckStateChanged, chkExcludeFiles.CheckStateChanged, chkDifferential.CheckStateChanged
         Try
             If chkNewerThan.Checked Then
                 lblAfterDate.Visible = True
