@@ -11,8 +11,8 @@ Partial Friend Class frmMain
     Public Delegate Sub UpdateErrorTextHandler(ByVal message As String)
 
     ''' <summary>
-    ''' Values run from 0 without gaps because SetupListLines loops from 0 to iErrors. A new list
-    ''' needs a value inside that range, or a new loop bound.
+    ''' Values run from 0 without gaps because the loops over the lists run from 0 to iErrors. A
+    ''' new list needs a value inside that range, or a new loop bound.
     ''' </summary>
     Private Enum eListIndex As Integer
         iCount = 0

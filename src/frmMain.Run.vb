@@ -178,7 +178,7 @@ Partial Friend Class frmMain
         Me.tsbCopy.Text = ""
         Try
             ' Indexes 0 to 3 address List, FirstLines, OtherLines and lblStatus alike.
-            For Q = 0 To 3 'clear Q list
+            For Q = 0 To eListIndex.iErrors 'clear Q list
                 Me.List(Q).Items.Clear()
                 Me.FirstLines(Q).Clear()
                 Me.OtherLines(Q).Clear()

@@ -52,15 +52,9 @@ Partial Friend Class frmMain
         Dim strCommand As String
         Dim lngLoop As Integer
         Dim LoadForm As Lorbeto.frmSplash
-        Dim S(3) As Label
 
-        S(0) = lblCountStatus
-        S(1) = lblCleanupStatus
-        S(2) = lblCopyStatus
-        S(3) = lblErrorStatus
-        ' lblStatus order must match the list indices set below: 0 count, 1 clean, 2 copy, 3
-        ' errors.
-        lblStatus = S
+        ' lblStatus is in eListIndex order: count, clean, copy, errors.
+        lblStatus = New Label() {lblCountStatus, lblCleanupStatus, lblCopyStatus, lblErrorStatus}
 
         Try
             tsbStatus.Text = ""
@@ -88,16 +82,14 @@ Partial Friend Class frmMain
 
             cLog.AddAction("Datapath: " & DataPath, "", "")
 
-            ' FirstListItem is called with the literal indices 1 and 2 for the clean and copy
-            ' lists, so these slots must not move.
-            List(0) = listCount
-            List(2) = listCopy
-            List(3) = listErrors
-            List(1) = listClean
+            List(eListIndex.iCount) = listCount
+            List(eListIndex.iCopy) = listCopy
+            List(eListIndex.iErrors) = listErrors
+            List(eListIndex.iClean) = listClean
 
             SetupListLines()
 
-            For lngLoop = 0 To 3
+            For lngLoop = 0 To eListIndex.iErrors
                 FirstLines(lngLoop) = New Collection
                 OtherLines(lngLoop) = New Collection
             Next lngLoop
@@ -216,7 +208,7 @@ Partial Friend Class frmMain
                 AllFinished()
                 Exit Sub
             End If
-            For lngLoop = 0 To 3
+            For lngLoop = 0 To eListIndex.iErrors
                 UpdateLists(lngLoop)
             Next
             ShowInfo()
@@ -299,7 +291,7 @@ Partial Friend Class frmMain
         cDelay.DoEventsForced()
     End Sub
 
-    Private Sub FirstListItem(ByVal Listindex As Integer, ByVal StringToAdd As String)
+    Private Sub FirstListItem(ByVal Listindex As eListIndex, ByVal StringToAdd As String)
         Try
             FirstLines(Listindex).Add(StringToAdd)
         Catch ex As System.Exception
@@ -388,11 +380,11 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub cCleanup_DoingFolder(ByVal Folder As String) Handles cCleanup.DoingFolder
-        FirstListItem(1, "Scanning " & Folder)
+        FirstListItem(eListIndex.iClean, "Scanning " & Folder)
     End Sub
 
     Private Sub cCopyFolder_DoingFolder(ByVal Folder As String) Handles cCopyFolder.DoingFolder
-        FirstListItem(2, "Processing " & Folder)
+        FirstListItem(eListIndex.iCopy, "Processing " & Folder)
     End Sub
 
     Private Sub DoCleanup()
@@ -444,7 +436,7 @@ Partial Friend Class frmMain
         If CleanupRunning = True Then Exit Sub
 
         Try
-            For lngLoop = 0 To 3
+            For lngLoop = 0 To eListIndex.iErrors
                 UpdateLists(lngLoop)
             Next
             PBCacheFiles.Value = 0
@@ -469,7 +461,7 @@ Partial Friend Class frmMain
             Running = False
             StopRunning = True
             cmdDoCount.Enabled = False
-            For lngLoop = 0 To 3
+            For lngLoop = 0 To eListIndex.iErrors
                 lblStatus(lngLoop).Text = ""
             Next
             PBCopyProgress.Value = 0
