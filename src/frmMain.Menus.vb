@@ -1,6 +1,5 @@
 Imports System.Windows.Forms.Application
 Imports System.IO
-Imports SJCopy
 Imports Lorbeto
 
 Partial Friend Class frmMain

@@ -350,7 +350,7 @@ Partial Friend Class frmMain
         '===========================================================================================
 
         Dim I, J, A As Integer
-        Dim B, Param, ErrStr, DestStr As String
+        Dim SwitchValue, Param, DestStr As String
         ' If the whole argument, quotes removed, has the ycopy2 extension, it is loaded as a job
         ' file and no switches are parsed.
         Dim JobFile As String = Replace(CommandString, """", "")
@@ -358,7 +358,6 @@ Partial Friend Class frmMain
         If cFile.ExtOnly(JobFile).ToLower = "ycopy2" Then
             LoadJob(JobFile)
         Else
-            ErrStr = ""
             Try
                 ' Switches are matched anywhere, ignoring case, and removed. This leaves only the
                 ' source and destination in the string.
@@ -395,12 +394,12 @@ Partial Friend Class frmMain
                             ' A value at the end of the line ends with it.
                             If J < 0 Then J = Len(CommandString)
                         End If
-                        ' When the value is quoted, B includes the closing quote, which the next
-                        ' line removes.
-                        B = Mid(CommandString, I + 16, (J - (I + 16)) + 1)
+                        ' When the value is quoted, SwitchValue includes the closing quote, which
+                        ' the next line removes.
+                        SwitchValue = Mid(CommandString, I + 16, (J - (I + 16)) + 1)
                         'param = parameter removed from string
-                        B = Replace(B, """", "", 1, -1, CompareMethod.Binary)
-                        Me.txtExcludeFolderFile.Text = B
+                        SwitchValue = Replace(SwitchValue, """", "", 1, -1, CompareMethod.Binary)
+                        Me.txtExcludeFolderFile.Text = SwitchValue
                         Me.chkExcludeFolderInFile.Checked = True
                         CommandString = Microsoft.VisualBasic.Left(CommandString, I - 1) & Mid(CommandString, J + 1)
                         ' Drops a leftover quote and space at the front of the remaining text.
@@ -431,10 +430,10 @@ Partial Friend Class frmMain
                             ' A value at the end of the line ends with it.
                             If J < 0 Then J = Len(CommandString)
                         End If
-                        B = Mid(CommandString, I + 21, (J - (I + 21)) + 1)
+                        SwitchValue = Mid(CommandString, I + 21, (J - (I + 21)) + 1)
                         'param = parameter removed from string
-                        B = Replace(B, """", "", 1, -1, CompareMethod.Binary)
-                        Me.txtDifferentialPrimary.Text = B
+                        SwitchValue = Replace(SwitchValue, """", "", 1, -1, CompareMethod.Binary)
+                        Me.txtDifferentialPrimary.Text = SwitchValue
                         Me.chkDifferential.Checked = True
                         CommandString = Microsoft.VisualBasic.Left(CommandString, I - 1) & Mid(CommandString, J + 1)
                         If Microsoft.VisualBasic.Left(CommandString, 2) = """ " Then
@@ -565,21 +564,18 @@ Partial Friend Class frmMain
 
     '===========================================================================================
     Private Sub UpdateLists(ByVal ListIndex As Integer)
-        Dim S As String
-        Dim ListItem As System.Windows.Forms.ListBox
-        S = ""
+        Dim ListBox As System.Windows.Forms.ListBox
         Try
 
             If (FirstLines(ListIndex).Count > 0) Or (OtherLines(ListIndex).Count > 0) Then
-                ListItem = List(ListIndex)
-                ListItem.SuspendLayout()
+                ListBox = List(ListIndex)
+                ListBox.SuspendLayout()
                 ' BeginUpdate stops repainting while many lines are added.
-                ListItem.BeginUpdate()
-                S = "Adding lines"
+                ListBox.BeginUpdate()
                 Try
                     ' Lines are moved from the front in order. Index 1 is the first item.
                     Do While OtherLines(ListIndex).Count > 0
-                        ListItem.Items.Add(OtherLines(ListIndex)(1))
+                        ListBox.Items.Add(OtherLines(ListIndex)(1))
                         OtherLines(ListIndex).Remove(1)
                     Loop
                 Catch ex As Exception
@@ -590,14 +586,13 @@ Partial Friend Class frmMain
                     Me.lblStatus(ListIndex).Text = FirstLines(ListIndex)(FirstLines(ListIndex).Count)
                     FirstLines(ListIndex).Clear()
                 End If
-                S = "Removing spare lines"
                 ' The oldest entries are dropped from the top so the list never holds more than
                 ' MaxListItems.
-                Do While ListItem.Items.Count > MaxListItems(ListIndex)
-                    ListItem.Items.RemoveAt(0)
+                Do While ListBox.Items.Count > MaxListItems(ListIndex)
+                    ListBox.Items.RemoveAt(0)
                 Loop
-                ListItem.EndUpdate()
-                ListItem.ResumeLayout()
+                ListBox.EndUpdate()
+                ListBox.ResumeLayout()
             End If
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod())
