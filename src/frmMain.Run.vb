@@ -105,7 +105,7 @@ Partial Friend Class frmMain
                             ' above zero, which the check above guarantees.
                             Me.SetupProgress(pbOverallCopy, 1, TotalFileCount)
                             Me.UpdateProgress(pbOverallCopy, cCopyFolder.FileCount)
-                            tsbCopy.Text = cCopyFolder.FileCount & " of " & TotalFileCount & " files done"
+                            tsbCopy.Text = Trim(cCopyFolder.FileCount & " of " & TotalFileCount & " files done. " & EstRem)
                         End If
                     Catch ex As Exception
                         cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)

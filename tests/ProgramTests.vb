@@ -60,6 +60,25 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub ACountedCopyShowsFilesDoneAndTimeLeft()
+        Dim Root As String = NewFolder()
+        For Q As Integer = 1 To 5
+            MakeFile(Path.Combine(Root, "Src"), "f" & Q & ".txt")
+        Next
+        Dim Copy = RunCopy(NewJob(Path.Combine(Root, "Dest"), Path.Combine(Root, "Src")))
+        Using Frm As New frmMain
+            Frm.txtDest.Text = Root
+            SetPrivate(Frm, "cCopyFolder", Copy)
+            SetPrivate(Frm, "CountDone", True)
+            SetPrivate(Frm, "CopyRunning", True)
+            SetPrivate(Frm, "TotalFileCount", 50)
+            SetPrivate(Frm, "StartTime", CSng(Microsoft.VisualBasic.Timer - 10))
+            CallPrivate(Frm, "ShowInfo")
+            Assert.Matches("^5 of 50 files done\. Approx \d+ seconds remaining\.$", Frm.tsbCopy.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheWindowDuringARunOnlyHidesIt()
         Dim Frm As New frmMain
         ' A handle without Show, which would load the form with the test host's command line.
