@@ -126,7 +126,7 @@ Partial Friend Class frmMain
         txtDest.Text = strPath
     End Sub
 
-    Private Sub cmdPicSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPickSource.Click
+    Private Sub cmdPickSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPickSource.Click
 
         Dim strPath As String
         strPath = SJVars.clsShared.cFileSel.GetPath("", "Select a source folder to add", True)
